@@ -107,7 +107,6 @@ Partial Class frmTorviRen
         '
         'ToolStripPanel1
         '
-        Me.ToolStripPanel1.BackColor = System.Drawing.Color.Transparent
         Me.ToolStripPanel1.Controls.Add(Me.MenuStrip1)
         Me.ToolStripPanel1.Controls.Add(Me.ToolStrip1)
         Me.ToolStripPanel1.Dock = System.Windows.Forms.DockStyle.Fill

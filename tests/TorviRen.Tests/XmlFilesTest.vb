@@ -1,0 +1,62 @@
+Imports System.Reflection
+
+Public Class XmlFilesTest
+
+    <Fact>
+    Public Sub PanoramaWithoutFileGivesEmptyFileInfoTableAndRoundTrips()
+        Dim path As String = IO.Path.Combine(NewAppDir(), "Panorama.xml")
+        Dim xml As New XMLPanorama("Panorama")
+        xml.ReadXML(path)
+        Dim table As DataTable = xml.ds.Tables("FileInfo")
+        Assert.Equal(0, table.Rows.Count)
+        table.Rows.Add("room1.swf", "Room 1")
+        xml.WriteXML(path)
+
+        Dim again As New XMLPanorama("Panorama")
+        again.ReadXML(path)
+        Dim row As DataRow = again.ds.Tables("FileInfo").Rows(0)
+        Assert.Equal("room1.swf", row("FileName"))
+        Assert.Equal("Room 1", row("DisplayName"))
+    End Sub
+
+    ''' <summary>XMLTorviRenConfig keeps its data set for the process; each test starts from an empty one.</summary>
+    Private Shared Sub ResetConfig()
+        GetType(XMLTorviRenConfig).GetField("dsTorviRenConfig", BindingFlags.NonPublic Or BindingFlags.Static) _
+            .SetValue(Nothing, New DataSet("TorviRenConfig"))
+        SystemProperty.ConfigXMLPath = IO.Path.Combine(NewAppDir(), "system", "TorviRenConfig.xml")
+    End Sub
+
+    <Fact>
+    Public Sub ConfigWithoutFileHasDefaultsAndChangesAnExistingFieldInMemory()
+        ResetConfig()
+        Assert.True(XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath))
+        Assert.Equal("360", XMLTorviRenConfig.GetFildes("Width"))
+        Assert.Equal("280", XMLTorviRenConfig.GetFildes("Height"))
+
+        XMLTorviRenConfig.AddFileds("Width", "500")
+        Assert.Equal("500", XMLTorviRenConfig.GetFildes("Width"))
+        Assert.False(File.Exists(SystemProperty.ConfigXMLPath))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigNewFieldIsWrittenToTheFileAndReadBack()
+        ResetConfig()
+        XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath)
+        Assert.True(XMLTorviRenConfig.WriteXML(SystemProperty.ConfigXMLPath))
+
+        XMLTorviRenConfig.AddFileds("Title", "abc")
+
+        Assert.Contains("<Title>abc</Title>", File.ReadAllText(SystemProperty.ConfigXMLPath))
+        Assert.Equal("abc", XMLTorviRenConfig.GetFildes("Title"))
+        Assert.Equal("360", XMLTorviRenConfig.GetFildes("Width"))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigMissingOrEmptyFieldGivesEmptyString()
+        ResetConfig()
+        XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath)
+        Assert.Equal(String.Empty, XMLTorviRenConfig.GetFildes("Depth"))
+        XMLTorviRenConfig.AddFileds("Height", "")
+        Assert.Equal(String.Empty, XMLTorviRenConfig.GetFildes("Height"))
+    End Sub
+End Class
