@@ -1062,6 +1062,9 @@ Public Class frmTorviRen
 
         '変更した文字列に色付け
         rtf = System.Text.RegularExpressions.Regex.Replace(rtf, "(\[{2}\s+%+.*?%+\s+]{2})", "\cf1\b $1\b0\cf0 ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        ' Mono writes each character above U+00FF as \' and 3 or 4 upper-case hex digits, which its
+        ' reader can't read back; RTF's \uN? form (N the signed 16-bit code) round-trips.
+        rtf = System.Text.RegularExpressions.Regex.Replace(rtf, "\\'([0-9A-F]{3,4})", Function(m) "\u" & Convert.ToInt16(m.Groups(1).Value, 16) & "?")
 
         ' Set before assigning Rtf because that assignment raises TextChanged again. The handler
         ' then skips recoloring once and clears the flag, instead of calling back into this
