@@ -35,3 +35,52 @@ Module TestEnv
         End Using
     End Function
 End Module
+
+''' <summary>
+''' A program folder laid out as the host leaves it (database, template, display settings, viewer
+''' files), with the settings MyApplication_Startup makes for a start with these arguments.
+''' </summary>
+Module ProgramFolder
+    Function StartFor(stockNumber As String, classification As String, Optional moviePublic As Integer = 1,
+                      Optional movieMember As Integer = 0, Optional readOnlyMode As Boolean = False) As String
+        Dim dir As String = NewAppDirWithDatabase()
+        Dim shipped As String = Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "app")
+        For Each file As String In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
+            Dim target As String = Path.Combine(dir, file.Substring(shipped.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            IO.File.Copy(file, target)
+        Next
+        CommandLineInfo.Company = "サンプル不動産"
+        CommandLineInfo.Tel = "03-0000-0000"
+        CommandLineInfo.StockNumber = stockNumber
+        CommandLineInfo.StockClassification = classification
+        CommandLineInfo.SoftType = "sa"
+        CommandLineInfo.MoviePublic = moviePublic
+        CommandLineInfo.MovieMember = movieMember
+        CommandLineInfo.IsReadOnlyMode = readOnlyMode
+
+        SystemProperty.WinXMLPath = dir & "\system\" & SystemProperty.ComputerName & "TorviRenWindow.xml"
+        WindowPosition.InitDataSet()
+        SystemProperty.ConfigXMLPath = dir & "\system\TorviRenConfig.xml"
+        GetType(XMLTorviRenConfig).GetField("dsTorviRenConfig", BindingFlags.NonPublic Or BindingFlags.Static) _
+            .SetValue(Nothing, New DataSet("TorviRenConfig"))
+        XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath)
+        SystemProperty.SourceImageDirPath = dir & "\system\TorviRenImgDir.txt"
+        Return dir
+    End Function
+
+    ''' <summary>The workspace of a /st:sa start.</summary>
+    Function Workspace() As String
+        Return Path.Combine(SystemProperty.AppPath, "workgopano", SystemProperty.ComputerName & "torviren")
+    End Function
+
+    ''' <summary>Panorama files to pick, with names as given.</summary>
+    Function SourceFiles(ParamArray names() As String) As String()
+        Dim dir As String = Path.Combine(SystemProperty.AppPath, "source")
+        Directory.CreateDirectory(dir)
+        Return names.Select(Function(n)
+                                File.WriteAllText(Path.Combine(dir, n), "swf")
+                                Return Path.Combine(dir, n)
+                            End Function).ToArray()
+    End Function
+End Module
