@@ -23,8 +23,7 @@ Module Dialogs
                             If window Is Nothing Then Return
                             timer.Stop()
                             handled.Add(window)
-                            Dim field As FieldInfo = window.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                            Seen.Add(window.Text & ":" & If(field Is Nothing, "", CStr(field.GetValue(window))))
+                            Seen.Add(Describe(window))
                             Dim answer As Action(Of Form) = pending.Dequeue()
                             watch()
                             answer(window)
@@ -32,6 +31,18 @@ Module Dialogs
                     timer.Start()
                 End Sub
         watch()
+        ' A window nobody answers would wait forever: after 20 s every open one is cancelled.
+        Dim watchdog As New Timer With {.Interval = 20000}
+        timers.Add(watchdog)
+        AddHandler watchdog.Tick,
+            Sub()
+                watchdog.Interval = 500
+                For Each window As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+                    Seen.Add("unanswered " & Describe(window))
+                    window.DialogResult = DialogResult.Cancel
+                Next
+            End Sub
+        watchdog.Start()
         Try
             action()
         Finally
@@ -39,6 +50,11 @@ Module Dialogs
         End Try
         Assert.Empty(pending)
     End Sub
+
+    Private Function Describe(window As Form) As String
+        Dim field As FieldInfo = window.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return window.Text & ":" & If(field Is Nothing, "", CStr(field.GetValue(window)))
+    End Function
 
     Function Press(result As DialogResult) As Action(Of Form)
         Return Sub(window) window.DialogResult = result
