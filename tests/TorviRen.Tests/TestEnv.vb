@@ -41,8 +41,8 @@ End Module
 ''' files), with the settings MyApplication_Startup makes for a start with these arguments.
 ''' </summary>
 Module ProgramFolder
-    Function StartFor(stockNumber As String, classification As String, Optional moviePublic As Integer = 1,
-                      Optional movieMember As Integer = 0, Optional readOnlyMode As Boolean = False) As String
+    ''' <summary>A program folder with the database, template, display settings and viewer files.</summary>
+    Function LayOut() As String
         Dim dir As String = NewAppDirWithDatabase()
         Dim shipped As String = Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "app")
         For Each file As String In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
@@ -50,6 +50,12 @@ Module ProgramFolder
             Directory.CreateDirectory(Path.GetDirectoryName(target))
             IO.File.Copy(file, target)
         Next
+        Return dir
+    End Function
+
+    Function StartFor(stockNumber As String, classification As String, Optional moviePublic As Integer = 1,
+                      Optional movieMember As Integer = 0, Optional readOnlyMode As Boolean = False) As String
+        Dim dir As String = LayOut()
         CommandLineInfo.Company = "サンプル不動産"
         CommandLineInfo.Tel = "03-0000-0000"
         CommandLineInfo.StockNumber = stockNumber
@@ -66,6 +72,17 @@ Module ProgramFolder
             .SetValue(Nothing, New DataSet("TorviRenConfig"))
         XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath)
         SystemProperty.SourceImageDirPath = dir & "\system\TorviRenImgDir.txt"
+        Return dir
+    End Function
+
+    ''' <summary>A published folder of property 1001 (/sc:0 /mp:1 /mm:0) listing room1.swf.</summary>
+    Function Publish(ParamArray extraFiles() As String) As String
+        Dim dir As String = Path.Combine(SystemProperty.AppPath, "Html", "a", "1001torviren")
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "Panorama.xml"), "<Panorama><FileInfo><FileName>room1.swf</FileName><DisplayName>居間</DisplayName></FileInfo></Panorama>")
+        For Each name As String In extraFiles.Concat({"room1.swf"})
+            File.WriteAllText(Path.Combine(dir, name), "x")
+        Next
         Return dir
     End Function
 
