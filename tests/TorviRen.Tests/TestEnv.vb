@@ -25,6 +25,12 @@ Module TestEnv
         Return dir
     End Function
 
+    ''' <summary>XMLTorviRenConfig keeps its data set for the process; this empties it, as a new start has it.</summary>
+    Sub EmptyConfig()
+        GetType(XMLTorviRenConfig).GetField("dsTorviRenConfig", BindingFlags.NonPublic Or BindingFlags.Static) _
+            .SetValue(Nothing, New DataSet("TorviRenConfig"))
+    End Sub
+
     ''' <summary>The first column of the first row of a query on the test's database.</summary>
     Function QueryDatabase(sql As String) As Object
         Using conn As New SqliteConnection("Data Source=" & Path.Combine(SystemProperty.AppPath, "db", "C7ProDB.mdb"))
@@ -68,8 +74,7 @@ Module ProgramFolder
         SystemProperty.WinXMLPath = dir & "\system\" & SystemProperty.ComputerName & "TorviRenWindow.xml"
         WindowPosition.InitDataSet()
         SystemProperty.ConfigXMLPath = dir & "\system\TorviRenConfig.xml"
-        GetType(XMLTorviRenConfig).GetField("dsTorviRenConfig", BindingFlags.NonPublic Or BindingFlags.Static) _
-            .SetValue(Nothing, New DataSet("TorviRenConfig"))
+        EmptyConfig()
         XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath)
         SystemProperty.SourceImageDirPath = dir & "\system\TorviRenImgDir.txt"
         Return dir

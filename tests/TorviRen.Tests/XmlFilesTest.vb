@@ -17,10 +17,9 @@ Public Class XmlFilesTest
         Assert.Equal("Room 1", row("DisplayName"))
     End Sub
 
-    ''' <summary>XMLTorviRenConfig keeps its data set for the process; each test starts from an empty one.</summary>
+    ''' <summary>Each test starts from an empty data set and a new program folder.</summary>
     Private Shared Sub ResetConfig()
-        GetType(XMLTorviRenConfig).GetField("dsTorviRenConfig", BindingFlags.NonPublic Or BindingFlags.Static) _
-            .SetValue(Nothing, New DataSet("TorviRenConfig"))
+        EmptyConfig()
         SystemProperty.ConfigXMLPath = IO.Path.Combine(NewAppDir(), "system", "TorviRenConfig.xml")
     End Sub
 
