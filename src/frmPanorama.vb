@@ -84,7 +84,7 @@ Public Class frmPanorama
 		dgvPanorama.DataSource = _xml.ds.Tables("FileInfo")
 		DGVMolding(dgvPanorama)
 
-		dgvPanorama.CurrentRow.Selected = False
+		dgvPanorama.ClearSelection()
 
 		' Follows the moved row. With 5 rows, Down on row 4 gives 5, which is out of range, so the
 		' fallback below selects row 4.
@@ -289,9 +289,9 @@ Public Class frmPanorama
 					' 削除リストに追加
 					delFileList.Add(fileName, Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & fileName)
 
-					' Removing the bound row also removes it from FileInfo, so it is left out of
-					' the saved XML.
-					dgv.Rows.RemoveAt(e.RowIndex)
+					' Deleting the bound row removes it from FileInfo and the grid, so it is left
+					' out of the saved XML.
+					CType(dgv.Rows(e.RowIndex).DataBoundItem, DataRowView).Delete()
 
 					checkChangeFlag = True
 				End If
@@ -446,7 +446,7 @@ Public Class frmPanorama
 		' NewRowIndex is -1 here, because users cannot add rows.
 		If (e.RowIndex <> dgv.NewRowIndex) Then
 			' Only edited cells are checked, so an untouched value is never rejected.
-			If (dgv.IsCurrentCellDirty) Then
+			If dgv.IsCurrentCellDirty OrElse (dgv.IsCurrentCellInEditMode AndAlso CType(dgv.EditingControl, IDataGridViewEditingControl).EditingControlValueChanged) Then
 				If (dgv.Columns(e.ColumnIndex).Name = "DisplayName") Then
 					If System.Text.RegularExpressions.Regex.IsMatch(e.FormattedValue.ToString(), "[\<\>\&]", _
 																	System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then

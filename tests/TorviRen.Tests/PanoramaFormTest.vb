@@ -84,7 +84,7 @@ Public Class PanoramaFormTest
         Assert.Equal({"確認:画像情報を削除しますか？", "確認:パノラマ画像の情報を保存します。" & vbCrLf & "よろしいですか？"}, Seen.Skip(1))
         Dim xml As New XMLPanorama("Panorama")
         xml.ReadXML(SystemProperty.PanoramaXMLPath)
-        Assert.Equal({"room1.swf", "room2.swf"}, xml.ds.Tables("FileInfo").Rows.Cast(Of DataRow)().Select(Function(r) r("FileName")).Skip(1))
+        Assert.Equal({"room1.swf", "room2.swf"}, xml.ds.Tables("FileInfo").Rows.Cast(Of DataRow)().Select(Function(r) r("FileName")))
         Assert.True(File.Exists(Path.Combine(Workspace(), "room2.swf")))
         Assert.False(File.Exists(Path.Combine(Workspace(), "old.swf")))
         Assert.Equal(DialogResult.OK, result)
@@ -116,20 +116,15 @@ Public Class PanoramaFormTest
                       For Each move As Tuple(Of Button, Integer) In {Tuple.Create(dialog.btnTop, 2), Tuple.Create(dialog.btnBottom, 0),
                                                                      Tuple.Create(dialog.btnUp, 3), Tuple.Create(dialog.btnDown, 2), Tuple.Create(dialog.btnDown, 3)}
                           dialog.dgvPanorama.CurrentCell = dialog.dgvPanorama.Rows(move.Item2).Cells("DisplayName")
-                          Try
-                              move.Item1.PerformClick()
-                          Catch ex As NullReferenceException
-                              ' Mono leaves no current row once the bound table is refilled, so the
-                              ' handler's CurrentRow.Selected = False fails after the rows have moved.
-                          End Try
-                          orders.Add(Names(dialog))
+                          move.Item1.PerformClick()
+                          orders.Add(Names(dialog) & "@" & dialog.dgvPanorama.CurrentRow.Index)
                       Next
                       dialog.btnClose.PerformClick()
                   End Sub,
                   Press(DialogResult.OK))
         dialog.Dispose()
 
-        Assert.Equal({"c,old,b,d", "old,b,d,c", "old,b,c,d", "old,b,d,c", "old,b,d,c"}, orders)
+        Assert.Equal({"c,old,b,d@0", "old,b,d,c@3", "old,b,c,d@2", "old,b,d,c@3", "old,b,d,c@3"}, orders)
     End Sub
 
     <Fact>
@@ -144,8 +139,6 @@ Public Class PanoramaFormTest
                           grid.CurrentCell = grid.Rows(0).Cells("DisplayName")
                           grid.BeginEdit(True)
                           grid.EditingControl.Text = name
-                          ' Typing marks the cell dirty on Windows; Mono's grid never sets that flag.
-                          GetType(DataGridView).GetField("isCurrentCellDirty", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(grid, True)
                           grid.CurrentCell = grid.Rows(1).Cells("DisplayName")
                           refused.Add(grid.CurrentCell.RowIndex = 0)
                           grid.CancelEdit()
