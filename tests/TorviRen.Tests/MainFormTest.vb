@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 Public Class MainFormTest
 
     ''' <summary>The image-selection dialog as Load shows it: the given files picked and registered.</summary>
@@ -228,20 +226,31 @@ Public Class MainFormTest
     End Sub
 
     <Fact>
-    Public Sub BrowserAndManualGoToTheDesktopHandlerAndItsFailureToTheErrorBox()
+    Public Sub BrowserAndManualHandThePageAndTheManualAddressToTheDesktopOpener()
         Dim dir As String = StartFor("1001", "0")
-        Using form As frmTorviRen = Open()
-            ' Mono here opens no page or address with the desktop's handler: Process.Start throws,
-            ' and in the running program that reaches the system-error handler below.
-            Dim browser As Win32Exception = Assert.Throws(Of Win32Exception)(Sub() form.tsbBrowser.PerformClick())
-            Assert.Throws(Of Win32Exception)(Sub() form.tsmiManual.PerformClick())
+        ' A desktop opener that records what it is given, first on PATH.
+        Dim bin As String = Path.Combine(dir, "bin"), calls As String = Path.Combine(dir, "calls.txt")
+        Directory.CreateDirectory(bin)
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "printf '[%s]\n' ""$@"" >> '" & calls & "'" & vbLf)
+        Shell("chmod +x """ & Path.Combine(bin, "xdg-open") & """", AppWinStyle.Hide, True)
+        Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
+        Try
+            Using form As frmTorviRen = Open()
+                form.tsbBrowser.PerformClick()
+                form.tsmiManual.PerformClick()
+            End Using
+            For attempt As Integer = 1 To 100
+                If File.Exists(calls) AndAlso File.ReadAllLines(calls).Length = 2 Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
 
-            Answering(Sub() Global.TorviRen.My.MyApplication.Application_ThreadException(form, New Threading.ThreadExceptionEventArgs(browser)),
-                      Press(DialogResult.OK))
-            Assert.StartsWith("システムエラー:システムエラーが発生しました。", Seen(0))
-            Dim log As String = File.ReadAllText(Path.Combine(dir, Date.Now.ToString("yyyy_MM_dd") & "_TorviRen.log"), Encoding.GetEncoding(932))
-            Assert.Contains("システムエラー" & vbCrLf & browser.Message, log)
-        End Using
+        Dim page As String = Path.Combine(Workspace(), "torviren.html")
+        Assert.True(File.Exists(page))
+        Assert.Equal({"[" & page & "]", "[http://www.manual-host.example/torviren/torviren_manual.pdf]"}, File.ReadAllLines(calls))
     End Sub
 
     <Fact>

@@ -4,13 +4,20 @@
 ''' </summary>
 Public Class StartTest
 
+    ''' <summary>
+    ''' Starts a process through the framework's own Process type, late bound: off Windows, TorviRen
+    ''' declares a System.Diagnostics.Process of its own, which makes the name ambiguous here.
+    ''' </summary>
+    Private Shared Function StartProcess(info As ProcessStartInfo) As Object
+        Return GetType(ProcessStartInfo).Assembly.GetType("System.Diagnostics.Process").GetMethod("Start", {GetType(ProcessStartInfo)}).Invoke(Nothing, {info})
+    End Function
+
     Private Shared Function Xdotool(arguments As String) As String
-        Dim info As New ProcessStartInfo("timeout", "60 xdotool " & arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using p As Process = Process.Start(info)
-            Dim output As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return output.Trim()
-        End Using
+        Dim p As Object = StartProcess(New ProcessStartInfo("timeout", "60 xdotool " & arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim output As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        p.Dispose()
+        Return output.Trim()
     End Function
 
     ''' <summary>Runs TorviRen.exe from a copy of the program folder; interact drives it until it ends.</summary>
@@ -20,14 +27,15 @@ Public Class StartTest
             IO.File.Copy(file, Path.Combine(dir, Path.GetFileName(file)))
         Next
         windowsBefore = Windows(".")
-        Using program As Process = Process.Start(New ProcessStartInfo("mono", "TorviRen.exe " & arguments) With {.WorkingDirectory = dir, .UseShellExecute = False})
-            interact()
-            If Not program.WaitForExit(60000) Then
-                program.Kill()
-                program.WaitForExit()
-            End If
-            Return program.ExitCode
-        End Using
+        Dim program As Object = StartProcess(New ProcessStartInfo("mono", "TorviRen.exe " & arguments) With {.WorkingDirectory = dir, .UseShellExecute = False})
+        interact()
+        If Not program.WaitForExit(60000) Then
+            program.Kill()
+            program.WaitForExit()
+        End If
+        Dim exitCode As Integer = program.ExitCode
+        program.Dispose()
+        Return exitCode
     End Function
 
     Private Shared windowsBefore As String()
