@@ -1065,6 +1065,12 @@ Public Class frmTorviRen
         ' Mono writes each character above U+00FF as \' and 3 or 4 upper-case hex digits, which its
         ' reader can't read back; RTF's \uN? form (N the signed 16-bit code) round-trips.
         rtf = System.Text.RegularExpressions.Regex.Replace(rtf, "\\'([0-9A-F]{3,4})", Function(m) "\u" & Convert.ToInt16(m.Groups(1).Value, 16) & "?")
+        ' Mono ends the document with \par and reads that back as one more line break; without it
+        ' the text read back is the text written.
+        rtf = System.Text.RegularExpressions.Regex.Replace(rtf, "\\par\s*}\s*$", "}")
+        ' Mono leaves some braces of a line's text unescaped when the line also holds a backslash or
+        ' other braces, and its reader drops them; escaped, they are read back as written.
+        rtf = System.Text.RegularExpressions.Regex.Replace(rtf, "(?<!\\)((?:\\\\)*)(?=[{}])(?<=\\generator Mono RichTextBox;}.*)([{}])(?!\s*$)", "$1\$2", System.Text.RegularExpressions.RegexOptions.Singleline)
 
         ' Set before assigning Rtf because that assignment raises TextChanged again. The handler
         ' then skips recoloring once and clears the flag, instead of calling back into this

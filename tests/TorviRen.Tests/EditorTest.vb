@@ -13,13 +13,18 @@ Public Class EditorTest
     End Sub
 
     <Fact>
-    Public Sub ChangingTheDesignSourceKeepsJapaneseTextBoldsTheKeysAndMarksTheWorkUnsaved()
+    Public Sub TypingInTheDesignSourceKeepsTheTextAsTypedBoldsTheKeysAndMarksTheWorkUnsaved()
         Using form As New frmTorviRen()
-            Dim text As String = "<!-- ▼ 編集不可領域 -->" & vbLf & "<p>[[ %会社名% ]] 様 [[ %物件番号% ]]</p>"
+            Dim text As String = "@media all {IE\:clientCaps {behavior:url(#default#clientcaps)}}" & vbLf & "<!-- ▼ 編集不可領域 -->" & vbLf & "<p>[[ %会社名% ]] 様 [[ %物件番号% ]]</p>"
             form.rtbHtml.Text = text
+            ' Typed at the caret, one change of the text a key.
+            form.rtbHtml.Select(text.IndexOf("様"), 0)
+            For Each key As Char In "御中 "
+                form.rtbHtml.SelectedText = key
+            Next
+            text = text.Insert(text.IndexOf("様"), "御中 ")
 
-            ' Mono's RTF reader ends the text with one more line break than its writer was given.
-            Assert.Equal(text, form.rtbHtml.Text.TrimEnd(ControlChars.Lf))
+            Assert.Equal(text, form.rtbHtml.Text)
             For Each key As String In {"[[ %会社名% ]]", "[[ %物件番号% ]]"}
                 form.rtbHtml.Select(text.IndexOf(key), key.Length)
                 Assert.True(form.rtbHtml.SelectionFont.Bold, key)

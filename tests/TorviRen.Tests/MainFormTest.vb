@@ -135,9 +135,8 @@ Public Class MainFormTest
             Assert.StartsWith("<p>編集中</p>", form.rtbHtml.Text)
 
             Answering(AddressOf form.tsmiReloadTemp.PerformClick, Press(DialogResult.OK))
-            ' Emptying the box first leaves Mono's extra line break of the RTF round trip before the text.
-            Assert.StartsWith("<p>保存済み [[ %会社名% ]]</p>", form.rtbHtml.Text.TrimStart(ControlChars.Lf))
-            Assert.StartsWith("<p>保存済み サンプル不動産</p>", Page().TrimStart())
+            Assert.Equal("<p>保存済み [[ %会社名% ]]</p>" & vbLf & "@selectbox@", form.rtbHtml.Text)
+            Assert.StartsWith("<p>保存済み サンプル不動産</p>", Page())
         End Using
     End Sub
 
