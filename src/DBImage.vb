@@ -50,6 +50,16 @@ Public Class DBImage
                 rtn.SimpleComment = ""
 
                 rtn.AddFlag = True
+            Else
+                ' The stored row is read into the record; AddFlag stays False.
+                rtn.ImageID = GetLongField("ID")
+                rtn.StockNumber = GetLongField("物件番号")
+                rtn.ImageType = GetLongField("種類")
+                rtn.SortNumber = GetLongField("表示順")
+                rtn.WebState = GetIntegerField("公開")
+                rtn.MemberState = GetIntegerField("画像公開")
+                rtn.Comment = GetStringField("コメント")
+                rtn.SimpleComment = GetStringField("簡易コメント")
             End If
 
             Return rtn

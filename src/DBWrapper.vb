@@ -34,6 +34,7 @@ Public MustInherit Class DBWrapper
     ' IDisposable
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
+            If disposing Then AllClose()
         End If
         Me.disposedValue = True
     End Sub
@@ -50,8 +51,8 @@ Public MustInherit Class DBWrapper
 #Region "Constructor"
     ''' <summary>
     ''' With no connection given, a new one is opened at once, so a failed open throws from the
-    ''' constructor. A given transaction is held so that ExecuteScalar, ExecuteReader and
-    ''' ExecuteNonQuery enlist their commands in it.
+    ''' constructor. A given transaction is held so that ExecuteScalar, ExecuteReader,
+    ''' ExecuteNonQuery and AdapterFill enlist their commands in it.
     ''' </summary>
     Protected Sub New(oleConn As OleDbConnection, Optional oleTran As OleDbTransaction = Nothing)
         If oleConn Is Nothing Then
@@ -292,7 +293,7 @@ Public MustInherit Class DBWrapper
 
     ''' <summary>
     ''' A numeric value is True only when it equals exactly 1, so 2 gives False. Text is True only
-    ''' as "true", "True" or "TRUE".
+    ''' as "true", "True" or "TRUE", which is also how a Boolean (a Yes/No column) is read.
     ''' </summary>
     Protected Function GetBoolField(ByVal str As [String]) As Boolean
         Try
@@ -301,7 +302,7 @@ Public MustInherit Class DBWrapper
             '0:FALSE 1:TRUE
             If reval Is Nothing Then
                 Return False
-            ElseIf IsNumeric(reval) Then
+            ElseIf IsNumeric(reval) AndAlso Not TypeOf reval Is Boolean Then
                 Return CBool(IIf((CInt(reval) = 1), True, False))
             ElseIf reval.ToString() = "true" Or reval.ToString() = "True" Or reval.ToString() = "TRUE" Then
                 Return True
@@ -366,6 +367,7 @@ Public MustInherit Class DBWrapper
         Dim datatable As New DataTable()
         Try
             Using comm As New OleDbCommand(sql, _conn)
+                If _oleDbTran IsNot Nothing Then comm.Transaction = _oleDbTran
                 Using adap As New OleDbDataAdapter(comm)
                     Try
                         adap.Fill(datatable)
@@ -388,6 +390,7 @@ Public MustInherit Class DBWrapper
     Protected Sub AdapterFill(ByVal sql As String, ByRef datatable As DataTable)
         Try
             Using comm As New OleDbCommand(sql, _conn)
+                If _oleDbTran IsNot Nothing Then comm.Transaction = _oleDbTran
                 Using adap As New OleDbDataAdapter(comm)
                     Try
                         adap.Fill(datatable)
@@ -463,10 +466,10 @@ Public MustInherit Class DBWrapper
             _oleDbReader = Nothing
             _oleDbAdapter = Nothing
 
-            ' The connection is closed here even when it was supplied by the caller, which ends it
-            ' for every other holder.
+            ' Only a connection this instance opened is closed; one supplied by the caller stays open
+            ' for its other holders.
             If _conn IsNot Nothing Then
-                If _conn.State <> ConnectionState.Closed Then
+                If _isNewConn AndAlso _conn.State <> ConnectionState.Closed Then
                     _conn.Close()
                     _conn.Dispose()
                 End If

@@ -46,7 +46,7 @@ Public Class DatabaseTest
     End Sub
 
     <Fact>
-    Public Sub GetImageInfoGivesDefaultsUntilTheTypeFiveRowExists()
+    Public Sub GetImageInfoGivesDefaultsUntilTheTypeFiveRowExistsThenReadsIt()
         NewAppDirWithDatabase()
         CommandLineInfo.MoviePublic = 1
         CommandLineInfo.MovieMember = 1
@@ -58,10 +58,48 @@ Public Class DatabaseTest
         Assert.Equal(1, info.WebState)
         Assert.Equal(1, info.MemberState)
 
-        QueryDatabase("INSERT INTO 画像マスタ (物件番号, 種類) VALUES (1001, 5)")
+        QueryDatabase("INSERT INTO 画像マスタ (物件番号, 種類, 表示順, 公開, 画像公開, コメント, 簡易コメント) VALUES (1001, 5, 2, 0, 1, 'パノラマ', 'p')")
         db = New DBImage()
-        Assert.False(db.GetImageInfo(1001).AddFlag)
+        info = db.GetImageInfo(1001)
         db.DBClose()
+        Assert.False(info.AddFlag)
+        Assert.Equal("1001 5 2 0 1 パノラマ p", String.Join(" ", info.StockNumber, info.ImageType, info.SortNumber, info.WebState,
+                                                        info.MemberState, info.Comment, info.SimpleComment))
+    End Sub
+
+    <Fact>
+    Public Sub DBCloseLeavesOpenAConnectionTheCallerGave()
+        NewAppDirWithDatabase()
+        Dim conn As Object = Activator.CreateInstance(GetType(DBImage).GetConstructors()(0).GetParameters()(0).ParameterType)
+        conn.ConnectionString = "Data Source=" & Path.Combine(SystemProperty.AppPath, "db", "C7ProDB.mdb")
+        conn.Open()
+        Dim db As New DBImage(conn)
+        db.GetImageInfo(1001)
+        db.DBClose()
+        Assert.Equal(ConnectionState.Open, conn.State)
+        conn.Dispose()
+    End Sub
+
+    ''' <summary>A subclass reading a Yes/No column through DBWrapper.</summary>
+    Private Class YesNoReader
+        Inherits DBWrapper
+        Sub New()
+            MyBase.New(Nothing)
+        End Sub
+
+        Function ReadFlag(sql As String) As Boolean
+            ExecuteReader(sql)
+            Read()
+            ReadFlag = GetBoolField("flag")
+            AllClose()
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub GetBoolFieldReadsATrueYesNoValueAsTrue()
+        NewAppDirWithDatabase()
+        QueryDatabase("CREATE TABLE flags (flag BIT); INSERT INTO flags VALUES (1)")
+        Assert.True(New YesNoReader().ReadFlag("SELECT flag FROM flags"))
     End Sub
 
     Private Shared Function NewImage(stockNumber As Long, memberState As Integer) As MstImageInfo
