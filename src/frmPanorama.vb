@@ -190,10 +190,13 @@ Public Class frmPanorama
 					Next
 
 					' An exception in a copy or delete skips this step, so the XML keeps its
-					' earlier contents.
+					' earlier contents and the dialog stays open with the work unsaved.
 					_xml.WriteXML(SystemProperty.PanoramaXMLPath)
 				Catch ex As Exception
 					MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+					checkChangeFlag = True
+					e.Cancel = True
+					Exit Sub
 				End Try
 			End If
 

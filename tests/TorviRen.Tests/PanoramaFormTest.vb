@@ -91,6 +91,34 @@ Public Class PanoramaFormTest
     End Sub
 
     <Fact>
+    Public Sub RegisterThatFailsToCopyKeepsTheDialogOpenWithTheWorkUnsaved()
+        Dim dialog As frmPanorama = NewDialog()
+        Answering(Sub() dialog.ShowDialog(),
+                  Sub(d)
+                      Drop(dialog, "room1.swf")
+                      Directory.Delete(Workspace(), True)
+                      dialog.btnAdd.PerformClick()
+                  End Sub,
+                  Press(DialogResult.OK),
+                  Sub(errorBox)
+                      ' 閉じる once the error box and the closing it stopped are over.
+                      errorBox.DialogResult = DialogResult.OK
+                      Dim later As New Timer With {.Interval = 300, .Enabled = True}
+                      AddHandler later.Tick, Sub()
+                                                 later.Dispose()
+                                                 dialog.btnClose.PerformClick()
+                                             End Sub
+                  End Sub,
+                  Press(DialogResult.OK))
+        Dim result As DialogResult = dialog.DialogResult
+        dialog.Dispose()
+
+        Assert.StartsWith("エラー:", Seen(2))
+        Assert.StartsWith("確認:保存を行っていない作業があります。", Seen(3))
+        Assert.Equal(DialogResult.Cancel, result)
+    End Sub
+
+    <Fact>
     Public Sub RegisterWithoutRowsWarns()
         Dim dialog As frmPanorama = NewDialog()
         Answering(Sub() dialog.ShowDialog(),
