@@ -31,6 +31,7 @@ Public Class WindowPosition
             dsWindow = New DataSet("WindowPosition")
 
         End If
+        Return True
     End Function
 
     ''' <summary>

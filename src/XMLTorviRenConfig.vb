@@ -84,17 +84,22 @@ Public Class XMLTorviRenConfig
 
         Try
             ' An existing field changes only in memory, while a new field is written straight to
-            ' the file and reloaded.
+            ' the file and reloaded; without the file it is added in memory like an existing one.
             If dsTorviRenConfig.Tables("Config").Columns.Contains(filedsName) Then
                 'フィールドが存在する場合セットし直す。
                 dsTorviRenConfig.Tables("Config").Rows(0).Item(filedsName) = value
             Else
                 '新規にフィールドを追加
-                MakeNodeValue("Config", filedsName, value)
+                If Not MakeNodeValue("Config", filedsName, value) Then
+                    dsTorviRenConfig.Tables("Config").Columns.Add(filedsName)
+                    dsTorviRenConfig.Tables("Config").Rows(0).Item(filedsName) = value
+                End If
             End If
+            Return True
 
         Catch ex As Exception
             Logger.LogWrite(ex.Message, Logger.MessageType.Err, ex)
+            Return False
         End Try
 
     End Function

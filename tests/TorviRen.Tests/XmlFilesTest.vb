@@ -24,7 +24,7 @@ Public Class XmlFilesTest
     End Sub
 
     <Fact>
-    Public Sub ConfigWithoutFileHasDefaultsAndChangesAnExistingFieldInMemory()
+    Public Sub ConfigWithoutFileHasDefaultsAndChangesOrAddsFieldsInMemory()
         ResetConfig()
         Assert.True(XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath))
         Assert.Equal("360", XMLTorviRenConfig.GetFildes("Width"))
@@ -32,6 +32,8 @@ Public Class XmlFilesTest
 
         XMLTorviRenConfig.AddFileds("Width", "500")
         Assert.Equal("500", XMLTorviRenConfig.GetFildes("Width"))
+        XMLTorviRenConfig.AddFileds("Title", "abc")
+        Assert.Equal("abc", XMLTorviRenConfig.GetFildes("Title"))
         Assert.False(File.Exists(SystemProperty.ConfigXMLPath))
     End Sub
 
