@@ -1010,8 +1010,8 @@ Public Class frmTorviRen
             vbTab & vbTab & vbTab & vbTab & "<param name=""movie"" value=""flashvr.swf""/>" & vbCrLf & _
             vbTab & vbTab & vbTab & vbTab & "<param name=""quality"" value=""MEDIUM""/>" & vbCrLf & _
             vbTab & vbTab & vbTab & vbTab & "<param name=""bgcolor"" value=""#ffffff""/>" & vbCrLf & _
-            vbTab & vbTab & vbTab & vbTab & "<param name=""flashvars"" value=""q=3&f;=96.418342969401&s;=@firstimg@&p;=359.999969&a;=-0.8""/>" & vbCrLf & _
-            vbTab & vbTab & vbTab & vbTab & "<embed src=""flashvr.swf"" flashvars=""q=3&f;=96.418342969401&s;=@firstimg@&p;=359.999969&a;=-0.8""" & _
+            vbTab & vbTab & vbTab & vbTab & "<param name=""flashvars"" value=""q=3&f=96.418342969401&s=@firstimg@&p=359.999969&a=-0.8""/>" & vbCrLf & _
+            vbTab & vbTab & vbTab & vbTab & "<embed src=""flashvr.swf"" flashvars=""q=3&f=96.418342969401&s=@firstimg@&p=359.999969&a=-0.8""" & _
             " quality=""MEDIUM""" & _
             " bgcolor=""#ffffff""" & _
             " width=""320""" & _
@@ -1092,7 +1092,8 @@ Public Class frmTorviRen
         Dim rtb As RichTextBox = CType(sender, RichTextBox)
         Try
             ' Freezes painting of the box while its whole RTF is rebuilt on each change. The
-            ' Finally passes IntPtr.Zero to release the lock even when recoloring throws.
+            ' Finally re-enables the box and passes IntPtr.Zero to release the lock even when
+            ' recoloring throws.
             LockWindowUpdate(rtb.Handle)
 
             rtb.Enabled = False
@@ -1105,10 +1106,10 @@ Public Class frmTorviRen
                 End If
                 isTextChange = False
             End If
-
-            rtb.Enabled = True
         Catch ex As Exception
+            Logger.LogWrite(ex.Message, Logger.MessageType.Err, ex)
         Finally
+            rtb.Enabled = True
             LockWindowUpdate(IntPtr.Zero)
         End Try
     End Sub

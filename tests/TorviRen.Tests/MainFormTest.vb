@@ -118,7 +118,7 @@ Public Class MainFormTest
             Assert.Contains("AllViewers.newViewer('room2.swf', 'slideshow', 1).setViewers( [].concat(viewers[1].flashvr) ).setDimensions(360, 280).assocElementId('av_2_if_slideshow_1');", html)
             Assert.Contains("<div id=""av_2_if_slideshow_1""style=""display: none;""></div>", html)
             Assert.Contains("<option value=""1"">room2</option>", html)
-            Assert.Contains("s;=room1.swf", html)
+            Assert.Contains("&s=room1.swf&", html)
             Assert.Contains("style=""width:360px;""", html)
             Assert.True(form.tsbAddHtml.Enabled)
             Assert.True(form.tsmiAddHTML.Enabled)
