@@ -433,8 +433,7 @@ Public MustInherit Class DBWrapper
         Try
 
             ' The database file is always db\C7ProDB.mdb under the application folder.
-            ' SystemDefine.DATASOURCE holds the same relative path and must change with it.
-            strPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & "db\C7ProDB.mdb"
+            strPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & SystemDefine.DATASOURCE
             strPassword = SystemDefine.DATABASE_PASSWORD
             strConnectString = My.Settings.OleDbConnection
 

@@ -283,23 +283,23 @@ Public Class frmTorviRen
             '固定キーの使用可チェック完了後のコマンドライン引数値を他formから参照するための設定
             If CommandLineInfo.StockClassification = "0" Then
                 If CommandLineInfo.MoviePublic = 1 And CommandLineInfo.MovieMember = 1 Then
-                    SystemProperty.TorviRenDirPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith("Html\kaiin\a", "\") & CommandLineInfo.StockNumber & "torviren"
+                    SystemProperty.TorviRenDirPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith(SystemDefine.MEMBER_DIR, "\") & CommandLineInfo.StockNumber & "torviren"
                 ElseIf CommandLineInfo.MoviePublic = 1 And CommandLineInfo.MovieMember = 0 Then
-                    SystemProperty.TorviRenDirPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith("Html\a", "\") & CommandLineInfo.StockNumber & "torviren"
+                    SystemProperty.TorviRenDirPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith(SystemDefine.HTML_DIR, "\") & CommandLineInfo.StockNumber & "torviren"
                 Else
-                    SystemProperty.TorviRenDirPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith("Jpeg\a", "\") & CommandLineInfo.StockNumber & "torviren"
+                    SystemProperty.TorviRenDirPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith(SystemDefine.JPEG_DIR, "\") & CommandLineInfo.StockNumber & "torviren"
                 End If
             Else
-                SystemProperty.TorviRenDirPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith("Jpeg\a", "\") & CommandLineInfo.StockNumber & "torviren"
+                SystemProperty.TorviRenDirPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith(SystemDefine.JPEG_DIR, "\") & CommandLineInfo.StockNumber & "torviren"
             End If
             'ユーザキー作成
             If CommandLineInfo.SoftType = "sa" Then
                 SystemProperty.WorkspacePath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & _
-                    Utils.AddBackslashEndsWith("workgopano", "\") & _
+                    Utils.AddBackslashEndsWith(SystemDefine.WORK_DIR, "\") & _
                     SystemProperty.ComputerName & "torviren"
             Else
                 SystemProperty.WorkspacePath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & _
-                Utils.AddBackslashEndsWith("workgopano", "\") & _
+                Utils.AddBackslashEndsWith(SystemDefine.WORK_DIR, "\") & _
                 SystemProperty.UserName & "torviren"
             End If
 
@@ -310,9 +310,9 @@ Public Class frmTorviRen
                 Directory.CreateDirectory(SystemProperty.WorkspacePath)
                 '必要なjsをコピー
                 File.Copy(Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & _
-                Utils.AddBackslashEndsWith("torviren_library", "\") & "autoviewer3.js", Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & "autoviewer3.js", True)
+                Utils.AddBackslashEndsWith(SystemDefine.LIBRARY_DIR, "\") & SystemDefine.JS_FILE, Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & SystemDefine.JS_FILE, True)
                 File.Copy(Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & _
-                Utils.AddBackslashEndsWith("torviren_library", "\") & "flashvr.swf", Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & "flashvr.swf", True)
+                Utils.AddBackslashEndsWith(SystemDefine.LIBRARY_DIR, "\") & SystemDefine.SWF_FILE, Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & SystemDefine.SWF_FILE, True)
             End If
             'GoPanoフォルダが存在する場合、workspaceにファイルをコピーする
             If Directory.Exists(SystemProperty.TorviRenDirPath) Then
@@ -328,13 +328,13 @@ Public Class frmTorviRen
             End If
 
             '計算済みテンプレートパスの設定
-            SystemProperty.TemplatePath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith("Temp", "\") & "gpswftemp.html"
+            SystemProperty.TemplatePath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith(SystemDefine.TEMPLATE_DIR, "\") & SystemDefine.SWF_TEMPLATE_HTML
             '計算済みパノラマXMLパスの設定
-            SystemProperty.PanoramaXMLPath = Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & "Panorama.xml"
+            SystemProperty.PanoramaXMLPath = Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & SystemDefine.PANORAMA_XML
             '計算済み内部stock番号の設定
             SystemProperty.TargetStockNumber = CommandLineInfo.StockNumber
             '計算済みGoPano用のHTMLパスの設定
-            SystemProperty.WorkTorviRenHTMLPath = Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & "torviren.html"
+            SystemProperty.WorkTorviRenHTMLPath = Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & SystemDefine.TORVIREN_HTML
             '計算済みテンプレートデータの読み込み
             If System.IO.File.Exists(SystemProperty.TemplatePath) Then
                 Try
@@ -885,14 +885,14 @@ Public Class frmTorviRen
             htmlData = Replace(Me.rtbHtml.Text, vbLf, vbCrLf)
             For Each fileInfo As DataRow In _xmlPano.ds.Tables("FileInfo").Rows
                 Dim javaScriptBase As String = _
-                    vbTab & vbTab & "viewers[@index@] = {flashvr: [new PV_FlashVRViewer(320, 240, {flashvars: 'q=3&f=96.418342969401&s=./@file@&p=359.999969&a=-0.8'})]" & vbTab & "};" & vbCrLf & _
-                    vbTab & vbTab & "AllViewers.newViewer('@file@', 'slideshow', @index@).setViewers( [].concat(viewers[@index@].flashvr) ).setDimensions(@width@, @height@).assocElementId('av_@number@_if_slideshow_@index@');" & vbCrLf
+                    SystemDefine.SWF_SCRIPT1 & vbCrLf & _
+                    SystemDefine.SWF_SCRIPT2 & vbCrLf
 
                 Dim divSwitchBoxBase As String = _
-                    vbTab & "<div id=""av_@number@_if_slideshow_@index@""style=""display: none;""></div>" & vbCrLf
+                    SystemDefine.HTML_DIV & vbCrLf
 
                 Dim selectBoxBase As String = _
-                    vbTab & vbTab & vbTab & "<option value=""@index@"">@displayname@</option>" & vbCrLf
+                    SystemDefine.HTML_SELECTBOX & vbCrLf
 
                 javaScriptBase = Replace(javaScriptBase, "@file@", fileInfo("FileName").ToString)
                 javaScriptBase = Replace(javaScriptBase, "@index@", index.ToString)

@@ -28,19 +28,19 @@ Namespace My
                 If CommandLineInfo.SoftType = "sa" Then
                     ' The file name is prefixed with the computer name for "sa" and the user name
                     ' for "ms", so each machine or each user keeps its own window file.
-                    SystemProperty.WinXMLPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith("system", "\") & SystemProperty.ComputerName & "TorviRenWindow.xml"
+                    SystemProperty.WinXMLPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith(SystemDefine.SYSTEM_DIR, "\") & SystemProperty.ComputerName & SystemDefine.WINDOW_XML
 
                 ElseIf CommandLineInfo.SoftType = "ms" Then
-                    SystemProperty.WinXMLPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith("system", "\") & SystemProperty.UserName & "TorviRenWindow.xml"
+                    SystemProperty.WinXMLPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith(SystemDefine.SYSTEM_DIR, "\") & SystemProperty.UserName & SystemDefine.WINDOW_XML
                 End If
 
 
                 WindowPosition.InitDataSet()
 
-                SystemProperty.ConfigXMLPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith("system", "\") & "TorviRenConfig.xml"
+                SystemProperty.ConfigXMLPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith(SystemDefine.SYSTEM_DIR, "\") & SystemDefine.CONFIG_XML
                 XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath)
 
-                SystemProperty.SourceImageDirPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith("system", "\") & "TorviRenImgDir.txt"
+                SystemProperty.SourceImageDirPath = Utils.AddBackslashEndsWith(SystemProperty.AppPath, "\") & Utils.AddBackslashEndsWith(SystemDefine.SYSTEM_DIR, "\") & SystemDefine.PANO_DIR_TXT
 
 
             Else
