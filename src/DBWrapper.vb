@@ -303,7 +303,7 @@ Public MustInherit Class DBWrapper
             If reval Is Nothing Then
                 Return False
             ElseIf IsNumeric(reval) AndAlso Not TypeOf reval Is Boolean Then
-                Return CBool(IIf((CInt(reval) = 1), True, False))
+                Return CInt(reval) = 1
             ElseIf reval.ToString() = "true" Or reval.ToString() = "True" Or reval.ToString() = "TRUE" Then
                 Return True
             Else

@@ -41,7 +41,6 @@ Public Class INIIO
         ' Returns def when the key or file is missing. The value is cut to capacity minus one
         ' characters because the buffer size counts the terminating null, so a capacity of 256
         ' reads at most 255.
-        Dim rValue As String = String.Empty
         Dim templete As StringBuilder
 
         templete = New StringBuilder()
@@ -50,9 +49,7 @@ Public Class INIIO
         '初期値はcapacity（StringBuilderオブジェクトに設定した文字列のバッファ サイズ）の長さと同じ
         GetPrivateProfileString(appName, keyName, def, templete, templete.Capacity, filePath)
 
-        rValue = templete.ToString()
-
-        Return rValue
+        Return templete.ToString()
     End Function
 
 #End Region

@@ -44,15 +44,11 @@ Public Class SystemProperty
 
         ' This is the folder of the executable, without a trailing separator. DBWrapper and Logger
         ' add one before joining file names.
-        Dim path As String = System.Windows.Forms.Application.StartupPath
-        AppPath = path
+        AppPath = System.Windows.Forms.Application.StartupPath
 
         ' The machine and logon user names are read once and never refreshed.
-        Dim compname As String = System.Environment.MachineName
-        ComputerName = compname
-
-        Dim user As String = System.Environment.UserName
-        UserName = user
+        ComputerName = System.Environment.MachineName
+        UserName = System.Environment.UserName
 
     End Sub
 

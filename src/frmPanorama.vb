@@ -125,7 +125,7 @@ Public Class frmPanorama
 #Region "フォームイベント"
 	Private Sub frmPanorama_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-		WindowPosition.ReadWindowPosition(CType(Me, Form))
+		WindowPosition.ReadWindowPosition(Me)
 
 		If File.Exists(SystemProperty.SourceImageDirPath) Then
 			' Code page 932 here must match the writer on close, or the stored path will not
@@ -176,7 +176,7 @@ Public Class frmPanorama
 						If File.Exists(addFileList(skey).ToString()) Then
 							' Overwrites any workspace file of the same name. Sources that no
 							' longer exist are skipped without a message.
-							File.Copy(addFileList(skey).ToString(), Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & skey.ToString(), True)
+							File.Copy(addFileList(skey).ToString(), Utils.AddBackslashEndsWith(SystemProperty.WorkspacePath, "\") & skey, True)
 						End If
 					Next
 
@@ -419,7 +419,7 @@ Public Class frmPanorama
 			dgvPanorama.Rows(i).Cells("DisplayName").Value = Path.GetFileNameWithoutExtension(filePath)
 
 			' 追加リストに追加
-			addFileList.Add(_xml.ds.Tables("FileInfo").Rows(i).Item("FileName").ToString(), filePath.ToString())
+			addFileList.Add(_xml.ds.Tables("FileInfo").Rows(i).Item("FileName").ToString(), filePath)
 
 			' 削除リストから除去
 			If delFileList.Contains(fileName) Then

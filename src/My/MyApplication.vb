@@ -1,5 +1,3 @@
-Imports TorviRen.alladex.soft.development.[Class]
-
 Namespace My
 
     Partial Friend Class MyApplication
@@ -172,7 +170,7 @@ Namespace My
 
                     Case "/rm:"
                         'ビュアーの周辺情報書き換えができ参照のみモードかどうか
-                        CommandLineInfo.IsReadOnlyMode = CBool(IIf(strPath = "2", True, False))
+                        CommandLineInfo.IsReadOnlyMode = (strPath = "2")
 
                     Case "/mp:"
                         'ビュアーの動画公開日数
