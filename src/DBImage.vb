@@ -115,7 +115,7 @@ Public Class DBImage
             UpdateStockImageFields(info.StockNumber, False)
 
             ' コミット
-            Comit()
+            Commit()
 
             ' On failure the work is rolled back and the exception rethrown, so False is never
             ' returned.
@@ -153,7 +153,7 @@ Public Class DBImage
             UpdateStockImageFields(stockNumber, True)
 
             ' コミット
-            Comit()
+            Commit()
 
             Return True
         Catch ex As Exception

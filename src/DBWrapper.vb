@@ -118,7 +118,7 @@ Public MustInherit Class DBWrapper
     ''' Does nothing when no transaction is held. The transaction stays referenced after commit, so
     ''' AllClose still disposes it.
     ''' </summary>
-    Protected Sub Comit()
+    Protected Sub Commit()
         Try
             'コミット
             If _oleDbTran IsNot Nothing Then
@@ -457,7 +457,7 @@ Public MustInherit Class DBWrapper
         '解放処理
         Try
             ' The transaction and reader are released before the connection is closed. Disposing a
-            ' transaction that was never committed rolls it back, so call Comit first.
+            ' transaction that was never committed rolls it back, so call Commit first.
             If _oleDbTran IsNot Nothing Then _oleDbTran.Dispose()
             If _oleDbReader IsNot Nothing Then _oleDbReader.Close()
             If _oleDbAdapter IsNot Nothing Then _oleDbAdapter.Dispose()

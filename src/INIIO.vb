@@ -41,15 +41,15 @@ Public Class INIIO
         ' Returns def when the key or file is missing. The value is cut to capacity minus one
         ' characters because the buffer size counts the terminating null, so a capacity of 256
         ' reads at most 255.
-        Dim templete As StringBuilder
+        Dim buffer As StringBuilder
 
-        templete = New StringBuilder()
-        templete.Capacity = capacity '最大読込み文字数
+        buffer = New StringBuilder()
+        buffer.Capacity = capacity '最大読込み文字数
 
         '初期値はcapacity（StringBuilderオブジェクトに設定した文字列のバッファ サイズ）の長さと同じ
-        GetPrivateProfileString(appName, keyName, def, templete, templete.Capacity, filePath)
+        GetPrivateProfileString(appName, keyName, def, buffer, buffer.Capacity, filePath)
 
-        Return templete.ToString()
+        Return buffer.ToString()
     End Function
 
 #End Region

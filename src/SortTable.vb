@@ -72,7 +72,7 @@ Public Class SortTable
         Dim i As Integer
         ' Set when the row already sits where the move would take it. dtTarget is then left as it
         ' is.
-        Dim bflg As Boolean
+        Dim alreadyInPlace As Boolean
 
         'レコードゼロの場合は処理終了
         If dtOld.Rows.Count = 0 Then
@@ -81,18 +81,18 @@ Public Class SortTable
         End If
 
         'ソート処理
-        Dim dataRow0 As DataRow = dtOld.Rows(rowIndex)
+        Dim movedRow As DataRow = dtOld.Rows(rowIndex)
         ' rowIndex must lie in 0 to Count - 1, otherwise the row lookup above throws.
         Select Case sorttype
             'トップ
             Case SortType.Top
                 If rowIndex = 0 Then
-                    bflg = True
+                    alreadyInPlace = True
                     Exit Select
                 End If
 
                 ' Rows A,B,C,D with rowIndex 2 give C,A,B,D.
-                dtWork.ImportRow(dataRow0) 'ソート後に一番最初に行くレコード
+                dtWork.ImportRow(movedRow) 'ソート後に一番最初に行くレコード
                 For Each dr As DataRow In dtOld.Rows
                     If rowIndex = i Then
                     Else
@@ -104,17 +104,17 @@ Public Class SortTable
             ' １つ上
             Case SortType.Up
                 If rowIndex = 0 Then
-                    bflg = True
+                    alreadyInPlace = True
                     Exit Select
                 End If
 
                 ' Swaps with the row above, so A,B,C,D with rowIndex 2 give A,C,B,D.
-                Dim dataRow1 As DataRow = dtOld.Rows(rowIndex - 1)
+                Dim neighborRow As DataRow = dtOld.Rows(rowIndex - 1)
                 For Each dr As DataRow In dtOld.Rows
                     If (rowIndex - 1) = i Then
-                        dtWork.ImportRow(dataRow0)
+                        dtWork.ImportRow(movedRow)
                     ElseIf rowIndex = i Then
-                        dtWork.ImportRow(dataRow1)
+                        dtWork.ImportRow(neighborRow)
                     Else
                         dtWork.ImportRow(dr)
                     End If
@@ -124,17 +124,17 @@ Public Class SortTable
             ' 1つ下
             Case SortType.Down
                 If rowIndex = dtOld.Rows.Count - 1 Then
-                    bflg = True
+                    alreadyInPlace = True
                     Exit Select
                 End If
 
                 ' Swaps with the row below, so A,B,C,D with rowIndex 1 give A,C,B,D.
-                Dim dataRow1 As DataRow = dtOld.Rows(rowIndex + 1)
+                Dim neighborRow As DataRow = dtOld.Rows(rowIndex + 1)
                 For Each dr As DataRow In dtOld.Rows
                     If (rowIndex + 1) = i Then
-                        dtWork.ImportRow(dataRow0)
+                        dtWork.ImportRow(movedRow)
                     ElseIf rowIndex = i Then
-                        dtWork.ImportRow(dataRow1)
+                        dtWork.ImportRow(neighborRow)
                     Else
                         dtWork.ImportRow(dr)
                     End If
@@ -144,7 +144,7 @@ Public Class SortTable
             ' ボトム
             Case SortType.Bottom
                 If rowIndex = dtOld.Rows.Count - 1 Then
-                    bflg = True
+                    alreadyInPlace = True
                     Exit Select
                 End If
 
@@ -156,11 +156,11 @@ Public Class SortTable
                     End If
                     i += 1
                 Next
-                dtWork.ImportRow(dataRow0) 'ソート後に一番最後に行くレコード
+                dtWork.ImportRow(movedRow) 'ソート後に一番最後に行くレコード
         End Select
 
         '移動不要の場合は処理しない
-        If Not bflg Then
+        If Not alreadyInPlace Then
             ' dtWork holds copies, so dtTarget may be the same table as dtOld. ImportRow matches
             ' columns by name and keeps each row's state and original values.
             dtTarget.Clear()

@@ -30,7 +30,7 @@ Public Class XMLPanorama
 
 #End Region
 
-#Region "Contractor"
+#Region "Constructor"
     Public Sub New(ByVal dsName As String)
 
         ds = New DataSet(dsName)

@@ -76,23 +76,23 @@ Public Class XMLTorviRenConfig
     ''' <summary>
     ''' フィールドをセット
     ''' </summary>
-    ''' <param name="filedsName">フィールド名</param>
+    ''' <param name="fieldName">フィールド名</param>
     ''' <param name="value">値</param>
     ''' <returns>true,false</returns>
     ''' <remarks></remarks>
-    Public Shared Function AddFileds(ByVal filedsName As String, ByVal value As String) As Boolean
+    Public Shared Function AddField(ByVal fieldName As String, ByVal value As String) As Boolean
 
         Try
             ' An existing field changes only in memory, while a new field is written straight to
             ' the file and reloaded; without the file it is added in memory like an existing one.
-            If dsTorviRenConfig.Tables("Config").Columns.Contains(filedsName) Then
+            If dsTorviRenConfig.Tables("Config").Columns.Contains(fieldName) Then
                 'フィールドが存在する場合セットし直す。
-                dsTorviRenConfig.Tables("Config").Rows(0).Item(filedsName) = value
+                dsTorviRenConfig.Tables("Config").Rows(0).Item(fieldName) = value
             Else
                 '新規にフィールドを追加
-                If Not MakeNodeValue("Config", filedsName, value) Then
-                    dsTorviRenConfig.Tables("Config").Columns.Add(filedsName)
-                    dsTorviRenConfig.Tables("Config").Rows(0).Item(filedsName) = value
+                If Not MakeNodeValue("Config", fieldName, value) Then
+                    dsTorviRenConfig.Tables("Config").Columns.Add(fieldName)
+                    dsTorviRenConfig.Tables("Config").Rows(0).Item(fieldName) = value
                 End If
             End If
             Return True
@@ -187,17 +187,17 @@ Public Class XMLTorviRenConfig
     ''' <summary>
     ''' フィールド値の取得
     ''' </summary>
-    ''' <param name="filedsName">フィールド名</param>
+    ''' <param name="fieldName">フィールド名</param>
     ''' <returns>戻り値</returns>
     ''' <remarks></remarks>
-    Public Shared Function GetFildes(ByVal filedsName As String) As String
+    Public Shared Function GetField(ByVal fieldName As String) As String
 
         Try
 
-            If CheckFildes(filedsName) Then
+            If CheckField(fieldName) Then
                 ' Reached only for a non-empty value, so a missing field and an empty one both
                 ' give String.Empty.
-                Return dsTorviRenConfig.Tables("Config").Rows(0).Item(filedsName).ToString
+                Return dsTorviRenConfig.Tables("Config").Rows(0).Item(fieldName).ToString
 
             Else
                 Return String.Empty
@@ -215,17 +215,17 @@ Public Class XMLTorviRenConfig
     ''' <summary>
     ''' フィールドのチェック
     ''' </summary>
-    ''' <param name="filedsName">フィールド名</param>
+    ''' <param name="fieldName">フィールド名</param>
     ''' <returns>true,false</returns>
     ''' <remarks></remarks>
-    Private Shared Function CheckFildes(ByVal filedsName As String) As Boolean
+    Private Shared Function CheckField(ByVal fieldName As String) As Boolean
 
         Try
             ' If Config is not loaded or has no rows, the exception is logged and False is
             ' returned.
-            If dsTorviRenConfig.Tables("Config").Columns.Contains(filedsName) Then
+            If dsTorviRenConfig.Tables("Config").Columns.Contains(fieldName) Then
                 ' A DBNull value gives "" here, so null counts as not set.
-                If Not dsTorviRenConfig.Tables("Config").Rows(0).Item(filedsName).ToString = String.Empty Then
+                If Not dsTorviRenConfig.Tables("Config").Rows(0).Item(fieldName).ToString = String.Empty Then
                     Return True
                 Else
                     Return False
@@ -248,7 +248,7 @@ Public Class XMLTorviRenConfig
     ''' </summary>
     ''' <remarks></remarks>
     Public Shared Sub ClearDataSet()
-        ' Removes rows but keeps tables and columns; later reads of Rows(0) fail and GetFildes
+        ' Removes rows but keeps tables and columns; later reads of Rows(0) fail and GetField
         ' returns String.Empty.
         dsTorviRenConfig.Clear()
     End Sub

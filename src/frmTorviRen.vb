@@ -897,8 +897,8 @@ Public Class frmTorviRen
                 javaScriptBase = Replace(javaScriptBase, "@file@", fileInfo("FileName").ToString)
                 javaScriptBase = Replace(javaScriptBase, "@index@", index.ToString)
                 javaScriptBase = Replace(javaScriptBase, "@number@", number.ToString)
-                javaScriptBase = Replace(javaScriptBase, "@width@", XMLTorviRenConfig.GetFildes("Width"))
-                javaScriptBase = Replace(javaScriptBase, "@height@", XMLTorviRenConfig.GetFildes("Height"))
+                javaScriptBase = Replace(javaScriptBase, "@width@", XMLTorviRenConfig.GetField("Width"))
+                javaScriptBase = Replace(javaScriptBase, "@height@", XMLTorviRenConfig.GetField("Height"))
                 javaScript = javaScript & javaScriptBase
 
                 divSwitchBoxBase = Replace(divSwitchBoxBase, "@index@", index.ToString)
@@ -938,7 +938,7 @@ Public Class frmTorviRen
 
             htmlData = Replace(htmlData, "@div@", divSwitchBox)
 
-            selectBox = vbTab & "<select id=""selectbox"" onChange=""getVal()"" style=""width:" & XMLTorviRenConfig.GetFildes("Width") & "px;"">" & vbCrLf & selectBox & vbTab & "</select>"
+            selectBox = vbTab & "<select id=""selectbox"" onChange=""getVal()"" style=""width:" & XMLTorviRenConfig.GetField("Width") & "px;"">" & vbCrLf & selectBox & vbTab & "</select>"
             htmlData = Replace(htmlData, "@selectbox@", selectBox)
 
             ' Fixed keys are replaced after the panorama blocks are inserted, so a key inside a

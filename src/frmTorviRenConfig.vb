@@ -7,17 +7,17 @@ Public Class frmTorviRenConfig
         ReadWindowPosition(Me)
 
         '初期化
-        numWidth.Value = XMLTorviRenConfig.GetFildes("Width")
+        numWidth.Value = XMLTorviRenConfig.GetField("Width")
         ' Setting Value throws if the stored number is outside the designer limits (width
         ' 160–1024, height 160–768).
-        numHeight.Value = XMLTorviRenConfig.GetFildes("Height")
+        numHeight.Value = XMLTorviRenConfig.GetField("Height")
 
     End Sub
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdd.Click
 
         '書き込み
-        XMLTorviRenConfig.AddFileds("Width", numWidth.Value.ToString)
-        XMLTorviRenConfig.AddFileds("Height", numHeight.Value.ToString)
+        XMLTorviRenConfig.AddField("Width", numWidth.Value.ToString)
+        XMLTorviRenConfig.AddField("Height", numHeight.Value.ToString)
         XMLTorviRenConfig.WriteXML(SystemProperty.ConfigXMLPath)
 
         DialogResult = Windows.Forms.DialogResult.OK

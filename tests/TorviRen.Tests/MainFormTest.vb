@@ -77,8 +77,8 @@ Public Class MainFormTest
     <Fact>
     Public Sub DisplaySettingsShowTheStoredSizeResetToDefaultsAndSaveTheNewSize()
         StartFor("1001", "0")
-        XMLTorviRenConfig.AddFileds("Width", "500")
-        XMLTorviRenConfig.AddFileds("Height", "300")
+        XMLTorviRenConfig.AddField("Width", "500")
+        XMLTorviRenConfig.AddField("Height", "300")
         Dim shown As String = Nothing, defaults As String = Nothing
         Using form As frmTorviRen = Open()
             Answering(AddressOf form.tsmiTorviRenConfig.PerformClick,

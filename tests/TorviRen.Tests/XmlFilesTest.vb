@@ -27,13 +27,13 @@ Public Class XmlFilesTest
     Public Sub ConfigWithoutFileHasDefaultsAndChangesOrAddsFieldsInMemory()
         ResetConfig()
         Assert.True(XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath))
-        Assert.Equal("360", XMLTorviRenConfig.GetFildes("Width"))
-        Assert.Equal("280", XMLTorviRenConfig.GetFildes("Height"))
+        Assert.Equal("360", XMLTorviRenConfig.GetField("Width"))
+        Assert.Equal("280", XMLTorviRenConfig.GetField("Height"))
 
-        XMLTorviRenConfig.AddFileds("Width", "500")
-        Assert.Equal("500", XMLTorviRenConfig.GetFildes("Width"))
-        XMLTorviRenConfig.AddFileds("Title", "abc")
-        Assert.Equal("abc", XMLTorviRenConfig.GetFildes("Title"))
+        XMLTorviRenConfig.AddField("Width", "500")
+        Assert.Equal("500", XMLTorviRenConfig.GetField("Width"))
+        XMLTorviRenConfig.AddField("Title", "abc")
+        Assert.Equal("abc", XMLTorviRenConfig.GetField("Title"))
         Assert.False(File.Exists(SystemProperty.ConfigXMLPath))
     End Sub
 
@@ -43,19 +43,19 @@ Public Class XmlFilesTest
         XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath)
         Assert.True(XMLTorviRenConfig.WriteXML(SystemProperty.ConfigXMLPath))
 
-        XMLTorviRenConfig.AddFileds("Title", "abc")
+        XMLTorviRenConfig.AddField("Title", "abc")
 
         Assert.Contains("<Title>abc</Title>", File.ReadAllText(SystemProperty.ConfigXMLPath))
-        Assert.Equal("abc", XMLTorviRenConfig.GetFildes("Title"))
-        Assert.Equal("360", XMLTorviRenConfig.GetFildes("Width"))
+        Assert.Equal("abc", XMLTorviRenConfig.GetField("Title"))
+        Assert.Equal("360", XMLTorviRenConfig.GetField("Width"))
     End Sub
 
     <Fact>
     Public Sub ConfigMissingOrEmptyFieldGivesEmptyString()
         ResetConfig()
         XMLTorviRenConfig.ReadXML(SystemProperty.ConfigXMLPath)
-        Assert.Equal(String.Empty, XMLTorviRenConfig.GetFildes("Depth"))
-        XMLTorviRenConfig.AddFileds("Height", "")
-        Assert.Equal(String.Empty, XMLTorviRenConfig.GetFildes("Height"))
+        Assert.Equal(String.Empty, XMLTorviRenConfig.GetField("Depth"))
+        XMLTorviRenConfig.AddField("Height", "")
+        Assert.Equal(String.Empty, XMLTorviRenConfig.GetField("Height"))
     End Sub
 End Class
