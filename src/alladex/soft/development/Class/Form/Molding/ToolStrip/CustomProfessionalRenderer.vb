@@ -9,11 +9,11 @@ Namespace alladex.soft.development.Class.Form.Molding.ToolStrip
     ''' LightGray, then Gray.
     ''' </summary>
     Public Class CustomProfessionalRenderer
+        Inherits ProfessionalColorTable
+
         '''<summary>
         '''ToolStrip エディタが塗りつぶされるグラデーションの始まりを表す色を取得します。
         '''</summary>
-        Inherits ProfessionalColorTable
-
         Public Overrides ReadOnly Property ToolStripGradientBegin() As System.Drawing.Color
             Get
                 Return Color.WhiteSmoke
