@@ -158,9 +158,9 @@ Public MustInherit Class DBWrapper
     ''' <summary>
     ''' DBNull becomes Nothing so the typed getters below only have to test one case.
     ''' </summary>
-    Protected Function GetField(ByVal i As Integer) As [Object]
+    Protected Function GetField(ByVal i As Integer) As Object
         Try
-            Dim reval As [Object] = _oleDbReader(i)
+            Dim reval As Object = _oleDbReader(i)
             If IsDBNull(reval) Then
                 Return Nothing
             Else
@@ -178,7 +178,7 @@ Public MustInherit Class DBWrapper
     ''' </summary>
     Protected Function GetIntegerField(ByRef i As Integer) As Integer
         Try
-            Dim reval As [Object] = GetField(i)
+            Dim reval As Object = GetField(i)
             If reval Is Nothing Then
                 Return 0
             ElseIf IsNumeric(reval) Then
@@ -191,9 +191,9 @@ Public MustInherit Class DBWrapper
         End Try
     End Function
 
-    Protected Function GetField(ByVal str As [String]) As [Object]
+    Protected Function GetField(ByVal str As String) As Object
         Try
-            Dim reval As [Object] = _oleDbReader(str)
+            Dim reval As Object = _oleDbReader(str)
             If IsDBNull(reval) Then
                 Return Nothing
             Else
@@ -207,9 +207,9 @@ Public MustInherit Class DBWrapper
     ''' <summary>
     ''' Same rules as GetIntegerField, but over the Long range.
     ''' </summary>
-    Protected Function GetLongField(ByVal str As [String]) As Long
+    Protected Function GetLongField(ByVal str As String) As Long
         Try
-            Dim reval As [Object] = GetField(str)
+            Dim reval As Object = GetField(str)
             If reval Is Nothing Then
                 Return 0
             ElseIf IsNumeric(reval) Then
@@ -222,9 +222,9 @@ Public MustInherit Class DBWrapper
         End Try
     End Function
 
-    Protected Function GetIntegerField(ByVal str As [String]) As Integer
+    Protected Function GetIntegerField(ByVal str As String) As Integer
         Try
-            Dim reval As [Object] = GetField(str)
+            Dim reval As Object = GetField(str)
             If reval Is Nothing Then
                 Return 0
             ElseIf IsNumeric(reval) Then
@@ -240,9 +240,9 @@ Public MustInherit Class DBWrapper
     ''' <summary>
     ''' NULL becomes an empty string, never Nothing.
     ''' </summary>
-    Protected Function GetStringField(ByVal str As [String]) As [String]
+    Protected Function GetStringField(ByVal str As String) As String
         Try
-            Dim reval As [Object] = GetField(str)
+            Dim reval As Object = GetField(str)
             If reval Is Nothing Then
                 Return ""
             Else
@@ -257,9 +257,9 @@ Public MustInherit Class DBWrapper
     ''' NULL, or a value that is not a date, returns DateTime.MinValue, which callers must treat as
     ''' no date.
     ''' </summary>
-    Protected Function GetDateField(ByVal str As [String]) As DateTime
+    Protected Function GetDateField(ByVal str As String) As DateTime
         Try
-            Dim reval As [Object] = GetField(str)
+            Dim reval As Object = GetField(str)
             If reval Is Nothing Then
                 Return DateTime.MinValue
             ElseIf IsDate(reval) Then
@@ -276,9 +276,9 @@ Public MustInherit Class DBWrapper
     ''' Unlike GetStringField, NULL or a non-date returns Nothing rather than an empty string.
     ''' strFormat is a .NET date format such as "yyyy/MM/dd".
     ''' </summary>
-    Protected Function GetStringDateField(ByVal str As [String], strFormat As [String]) As [String]
+    Protected Function GetStringDateField(ByVal str As String, strFormat As String) As String
         Try
-            Dim reval As [Object] = GetField(str)
+            Dim reval As Object = GetField(str)
             If reval Is Nothing Then
                 Return Nothing
             ElseIf IsDate(reval) Then
@@ -295,9 +295,9 @@ Public MustInherit Class DBWrapper
     ''' A numeric value is True only when it equals exactly 1, so 2 gives False. Text is True only
     ''' as "true", "True" or "TRUE", which is also how a Boolean (a Yes/No column) is read.
     ''' </summary>
-    Protected Function GetBoolField(ByVal str As [String]) As Boolean
+    Protected Function GetBoolField(ByVal str As String) As Boolean
         Try
-            Dim reval As [Object] = GetField(str)
+            Dim reval As Object = GetField(str)
 
             '0:FALSE 1:TRUE
             If reval Is Nothing Then
@@ -318,7 +318,7 @@ Public MustInherit Class DBWrapper
     ''' Returns the first column of the first row. No rows gives Nothing, which CInt turns into 0. A
     ''' NULL result throws InvalidCastException.
     ''' </summary>
-    Protected Function ExecuteScalar(ByVal sql As [String]) As Integer
+    Protected Function ExecuteScalar(ByVal sql As String) As Integer
         Dim reval As Integer = 0
         Try
             Using cmd As OleDbCommand = New OleDbCommand()
@@ -342,7 +342,7 @@ Public MustInherit Class DBWrapper
     ''' or AllClose. Close it before the next ExecuteReader, because this call overwrites the held
     ''' reference.
     ''' </summary>
-    Protected Sub ExecuteReader(ByVal sql As [String])
+    Protected Sub ExecuteReader(ByVal sql As String)
         Try
             Using cmd As OleDbCommand = New OleDbCommand()
                 If _oleDbTran IsNot Nothing Then
@@ -408,7 +408,7 @@ Public MustInherit Class DBWrapper
     ''' <summary>
     ''' The affected row count is discarded.
     ''' </summary>
-    Protected Sub ExecuteNonQuery(ByVal sql As [String])
+    Protected Sub ExecuteNonQuery(ByVal sql As String)
         Try
             Using cmd As OleDbCommand = New OleDbCommand()
                 cmd.Connection = _conn
